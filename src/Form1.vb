@@ -67,9 +67,9 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' The first close is cancelled and only sets the flag; the thread later calls
-        ' Application.Exit, and this check then lets the form close.
-        If 0 = Interlocked.CompareExchange(stopFlg, 0, 0) Then
+        ' Each close but the thread's own Application.Exit is cancelled and only sets the flag;
+        ' the thread later calls Application.Exit, and this check then lets the form close.
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then
 
             Interlocked.Exchange(stopFlg, 1)
             e.Cancel = True

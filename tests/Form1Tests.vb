@@ -83,9 +83,11 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub FirstCloseIsCancelledThenTheLoopEndsAndTheProgramExits()
+    Public Sub EachCloseIsCancelledThenTheLoopEndsAndTheProgramExits()
+        ' A second close before the loop ends must be cancelled too, or the loop's next Invoke meets a disposed form.
         CloseForm()
-        Assert.Equal({True}, closeCancels.ToArray())
+        CloseForm()
+        Assert.Equal({True, True}, closeCancels.ToArray())
         WaitFor("TextBox2", "終了処理中です...")
         Assert.True(ui.Join(5000), "Application.Run did not return")
     End Sub
