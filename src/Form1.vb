@@ -32,10 +32,10 @@ Public Class Form1
                 Dim rcvBytes() As Byte = UdpClient.Receive(remoteEP)
                 Dim rcvMsg As String = Encoding.ASCII.GetString(rcvBytes)
                 ' 受信したデータと送信者の情報をコンソールに出力する。
-                Console.WriteLine(rcvMsg.ToString())
+                Console.WriteLine(rcvMsg)
                 Console.WriteLine("address:" + remoteEP.Address.ToString _
                      + "、port:" + remoteEP.Port.ToString())
-                Me.Invoke(proc, 2, rcvMsg.ToString + "/" + remoteEP.Address.ToString)
+                Me.Invoke(proc, 2, rcvMsg + "/" + remoteEP.Address.ToString)
                 ' エラーが発生したときはその情報をコンソールに出力する。
             Catch ex As Exception
                 Console.WriteLine(ex.ToString())
